@@ -1,0 +1,3 @@
+'後のための予備：JWWの色設定を読むクラス（Working_Array.JwwColor）
+Public Class GetJwwRegistColor
+End Class
