@@ -14,8 +14,8 @@ Public Class jwc_tenp_read
     Public Structure P_Sen
         Dim dblX1 As Double, dblY1 As Double
         Dim dblX2 As Double, dblY2 As Double
-        Dim shtPenColor As Short
-        Dim shtType As Short
+        Dim shtPenColor As String   '線色（Element_Data_Setが文字列で比較する）
+        Dim shtType As String       '線種
         Dim strZukeiZokusei As String
     End Structure
     '円・円弧
@@ -26,8 +26,8 @@ Public Class jwc_tenp_read
         Dim dblHenpei As Double
         Dim dblKatamuki As Double
         Dim bytZenenFlag As Byte    '1:全円
-        Dim shtPenColor As Short
-        Dim shtType As Short
+        Dim shtPenColor As String
+        Dim shtType As String
     End Structure
     '文字
     Public Structure P_Moji
@@ -52,7 +52,7 @@ Public Class jwc_tenp_read
     '点
     Public Structure P_Ten
         Dim dblX1 As Double, dblY1 As Double
-        Dim shtPenColor As Short
+        Dim shtPenColor As String
         Dim strZukeiZokusei As String
     End Structure
     '寸法
