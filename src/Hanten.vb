@@ -67,19 +67,21 @@ Module Hanten
         Else
             dblOldX = dblX1
             dblOldY = dblY1
-            dblEndX = dblX1 - dblOldX
-            dblEndY = dblY1 - dblOldY
+            dblEndX = dblX2 - dblOldX
+            dblEndY = dblY2 - dblOldY
             dblLineX = dblX2 - dblOldX
             dblLineY = dblY2 - dblOldY
             ' The target is moved relative to the first point so the rotation can be made about
             ' the origin.
             dblMoveX = dblTarGetX - dblOldX
             dblMoveY = dblTarGetY - dblOldY
-            dblMae_Angle = Math.Atan(dblEndY / dblEndX) * Math.PI / 180
-            Debug.WriteLine("ラジアン　" & dblMae_Angle)
-            dblAfterKaku = Math.Atan(dblMoveY / dblTarGetX) * Math.PI / 180
+            dblMae_Angle = Math.Atan(dblEndY / dblEndX) * 180 / Math.PI
+            Debug.WriteLine("角度　" & dblMae_Angle)
+            dblAfterKaku = Math.Atan(dblMoveY / dblMoveX) * 180 / Math.PI
+            ' dblKaku is the target's angle mirrored about the line, so the target turns by its
+            ' difference from the target's own angle.
             dblKaku = dblMae_Angle + (dblMae_Angle - dblAfterKaku)
-            Rotation.MojiRotation(0, 0, dblMoveX, dblMoveY, dblKaku)
+            Rotation.MojiRotation(0, 0, dblMoveX, dblMoveY, dblKaku - dblAfterKaku)
             dblTarGetX = dblOldX + dblMoveX
             dblTarGetY = dblOldY + dblMoveY
         End If

@@ -337,8 +337,8 @@ Module MakeJwwObject
                     Working_Array.strWbuff.Append("pn")
                     Working_Array.strWbuff.Append(.JwcTempData.Sudtten(intTenPoint).shtPenColor)
                     Working_Array.strWbuff.Append(vbCrLf)
-                    If .JwcTempData.SudtSen(intTenPoint).strZukeiZokusei = "z3" Then
-                        Working_Array.strWbuff.Append(.JwcTempData.SudtSen(intTenPoint).strZukeiZokusei)
+                    If .JwcTempData.Sudtten(intTenPoint).strZukeiZokusei = "z3" Then
+                        Working_Array.strWbuff.Append(.JwcTempData.Sudtten(intTenPoint).strZukeiZokusei)
                         Working_Array.strWbuff.Append(vbCrLf)
                     End If
                     Working_Array.strWbuff.Append("pt ")
