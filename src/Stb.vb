@@ -683,7 +683,7 @@ Module Stb
                                         End If
                                     Case "floor"
                                         .strName = strData(1) & .strName
-                                    Case "isCanti"
+                                    Case "isFoundation"
                                         strTemp = StrConv(strData(1), VbStrConv.Uppercase)
                                         If strTemp = "TRUE" Then
                                             .strFundation = "TRUE"
@@ -769,9 +769,8 @@ Module Stb
                                         If .strFundation = "TRUE" Then limit_cover = limit_cover + 10
                                         ' The minimum is 30 mm, or 40 mm when strFundation is
                                         ' already "TRUE". For example, a raw 25 becomes 30, and a
-                                        ' foundation beam's 35 becomes 40. The comparison is
-                                        ' case-sensitive, and strFundation must be set by an
-                                        ' attribute earlier on the same line.
+                                        ' foundation beam's 35 becomes 40. isFoundation is stored
+                                        ' upper-cased, and it must come earlier on the same line.
                                         If .dblKaburi_L < limit_cover Then
                                             .dblKaburi_L = limit_cover
                                         End If
