@@ -206,8 +206,10 @@ Module MakeJwwObject
             If UBound(.JwcTempData.SudtSolid) <> 0 Then
                 For intSolidPoint = 1 To UBound(.JwcTempData.SudtSolid)
                     ' Every solid writes its own lc10 colour line, whether or not the colour
-                    ' matches the solid before it. udtPrevColor is not updated here.
+                    ' matches the solid before it. udtPrevColor is cleared, so the next line,
+                    ' point or dimension writes its own lc again.
                     Working_Array.strWbuff.Append("lc10 " & .JwcTempData.SudtSolid(intSolidPoint).intPenColor & vbCrLf)
+                    udtPrevColor = ""
                     Select Case .JwcTempData.SudtSolid(intSolidPoint).strSolidType
                         Case "sl2"
                             dblEX1 = .JwcTempData.SudtSolid(intSolidPoint).dblX1 + dbl_X + dblOffSetX
@@ -278,8 +280,9 @@ Module MakeJwwObject
                             Working_Array.strWbuff.Append(" ")
                             Working_Array.strWbuff.Append(dblEEK)
                             Working_Array.strWbuff.Append(vbCrLf)
-                        ' Other solid types translate and rotate only the first point. The
-                        ' remaining six values are written exactly as stored.
+                        ' Other solid types translate and rotate only the first point, and
+                        ' add the rotation (in radians) to the start angle. The other five
+                        ' values are written exactly as stored.
                         Case Else
                             dblEX1 = .JwcTempData.SudtSolid(intSolidPoint).dblX1 + dbl_X + dblOffSetX
                             dblEY1 = .JwcTempData.SudtSolid(intSolidPoint).dblY1 + dbl_Y + dblOffSetY
@@ -290,7 +293,7 @@ Module MakeJwwObject
                             dblESK = .JwcTempData.SudtSolid(intSolidPoint).dblX4
                             dblEEK = .JwcTempData.SudtSolid(intSolidPoint).dblY4
                             MojiRotation(dbl_X, dbl_Y, dblEX1, dblEY1, dbl_Kakudo)
-                            .JwcTempData.SudtSolid(intSolidPoint).dblX3 = .JwcTempData.SudtSolid(intSolidPoint).dblX3 + (dbl_Kakudo * Math.PI / 180)
+                            dblEX2 = dblEX2 + (dbl_Kakudo * Math.PI / 180)
                             Working_Array.strWbuff.Append(.JwcTempData.SudtSolid(intSolidPoint).strSolidType)
                             Working_Array.strWbuff.Append(" ")
                             Working_Array.strWbuff.Append(dblEX1)

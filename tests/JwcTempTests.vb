@@ -73,6 +73,19 @@ Public Class JwcTempTests
     End Sub
 
     <Fact>
+    Public Sub ElementDataSet_RotatesSolidAngleWithoutChangingDataAndWritesColourAfterSolid()
+        Dim strFile As String = Path.GetTempFileName()
+        File.WriteAllLines(strFile, {"lc6", " 0 0 1 0", "lc10 5", "sc 0 0 5 1 0 360 100", "pn6", "pt 1 2"})
+        CL.JwcTempRead(strFile)
+        File.Delete(strFile)
+        Element_Data_Set(CL, 0, 0, 90)
+        Element_Data_Set(CL, 0, 0, 90)
+        Dim strLines() As String = Lines().Select(AddressOf Tidy).ToArray()
+        Assert.Equal({"lc6", "lt0", "0 0 0 1", "lc10 5", "sc 0 0 5 1 1.570796 360 100 0", "lc6", "pn6", "pt -2 1"}, strLines.Take(8))
+        Assert.Equal(strLines.Take(8), strLines.Skip(8))
+    End Sub
+
+    <Fact>
     Public Sub AddAndDelete_KeepOrderAndIndexZeroEmpty()
         Dim data As JwcData = New LANRIRIX.jwc_tenp_read().JwcTempData
         For i = 1 To 4
