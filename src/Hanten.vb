@@ -109,9 +109,9 @@ Module Hanten
                         Calc = dblKakudo + 90
                     Case 90 To 180
                         Calc = -90 + dblKakudo
-                    Case -90 To -180
+                    Case -180 To -90
                         Calc = 180 - dblKakudo
-                    Case 0 To -90
+                    Case -90 To 0
                         Calc = dblKakudo - 90
                 End Select
 
@@ -121,9 +121,9 @@ Module Hanten
                         Calc = dblKakudo - 90
                     Case 90 To 180
                         Calc = -180 - (dblKakudo - 180)
-                    Case -90 To -180
+                    Case -180 To -90
                         Calc = 180 - (dblKakudo + 180)
-                    Case 0 To -90
+                    Case -90 To 0
                         Calc = -dblKakudo
                 End Select
 
@@ -133,9 +133,9 @@ Module Hanten
                         Calc = -180 + dblKakudo
                     Case 90 To 180
                         Calc = dblKakudo - 180
-                    Case -90 To -180
+                    Case -180 To -90
                         Calc = dblKakudo + 180
-                    Case 0 To -90
+                    Case -90 To 0
                         Calc = 180 + dblKakudo
                 End Select
 

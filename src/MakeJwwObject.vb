@@ -1102,11 +1102,11 @@ Module MakeJwwObject
             '----------------------------------------------------------------------------------------
             '距離取得
             Dim d As Double
-            ' "#,0" rounds to a whole number with thousands separators: a distance of 1234.6
-            ' becomes "1,235".
+            ' "0" rounds to a whole number: a distance of 1234.6 becomes "1235", and
+            ' MakeSunpoText adds the thousands separators when the comma setting is on.
             d = kyori.Kyori(dblTargetX1, dblTargetY1, dblTargetX2, dblTargetY2)
             MakeSunpoText(dblTargetX1, dblTargetY1, dblTargetX2, dblTargetY2, dblKitenX, dblKitenY, dblKakudo, _
-                          d.ToString("#,0"), Working_Array.JwwSunpo.JwwSunpoState.intMOJINO, strSunpoMojiKitenMode, _
+                          d.ToString("0"), Working_Array.JwwSunpo.JwwSunpoState.intMOJINO, strSunpoMojiKitenMode, _
                           0, dblHanare, dblHikidashiNagasa)
 
             '----------------------------------------------------------------------------------------
@@ -1155,12 +1155,12 @@ Module MakeJwwObject
         '文字間隔
         dblHabaP(0) = dblMojilong * Math.Cos(dblKakudo * Math.PI / 180)
         dblHabaP(1) = dblMojilong * Math.Sin(dblKakudo * Math.PI / 180)
-        ' Any component below 0.00001, including every negative one, is written as 0. This
-        ' removes residue such as cos 90 degrees, which comes out near 6e-17 rather than 0.
-        If dblHabaP(0) < dblYeni Then
+        ' Any component within 0.00001 of 0 is written as 0. This removes residue such as
+        ' cos 90 degrees, which comes out near 6e-17 rather than 0.
+        If Math.Abs(dblHabaP(0)) < dblYeni Then
             dblHabaP(0) = 0
         End If
-        If dblHabaP(1) < dblYeni Then
+        If Math.Abs(dblHabaP(1)) < dblYeni Then
             dblHabaP(1) = 0
         End If
 
@@ -1169,7 +1169,7 @@ Module MakeJwwObject
             Case 0
                 dblTargetY1 = dblTargetY1 + dblHanare + dblHikidashiNagasa
                 dblTargetY2 = dblTargetY2 + dblHanare + dblHikidashiNagasa
-            Case 90
+            Case Else
                 dblTargetX1 = dblTargetX1 - dblHanare - dblHikidashiNagasa
                 dblTargetX2 = dblTargetX2 - dblHanare - dblHikidashiNagasa
         End Select

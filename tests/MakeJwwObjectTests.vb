@@ -26,6 +26,10 @@ Public Class MakeJwwObjectTests
         Assert.Equal({"lt1", "lc5", "z3", "0 2 0 12", "z3", "pn3", "pt 0 12 1 0 0",
                       "z3", "100 2 100 12", "z3", "pt 100 12 1 0 0",
                       "lc4", "lt1", "msg", "0 12 100 12", "cs 46 12 8 0 ""100"}, Lines())
+        '3桁区切りの設定が無ければ区切らない
+        strWbuff.Clear()
+        MakeSunpo(0, 0, 0, 0, 1234, 0, 2, 10, "LR", "", "C", "LR", 0, 3, 4, 5)
+        Assert.EndsWith("""1234", Lines().Last())
     End Sub
 
     <Fact>
