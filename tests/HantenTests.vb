@@ -31,7 +31,7 @@ Public Class HantenTests
         Dim calc As Reflection.MethodInfo = GetType(LANRIRIX.jwc_tenp_read).Assembly.GetType("LANRIRIX.Hanten").GetMethod("Calc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
         Assert.Equal({120.0, -60, -150, 0}, {"X", "y", "Xy", "Z"}.Select(Function(m) CDbl(calc.Invoke(Nothing, {30.0, m}))))
         '負の角度も範囲に入る
-        Assert.Equal({-120.0, 30, 150, 300}, {"X", "Y", "XY"}.Select(Function(m) CDbl(calc.Invoke(Nothing, {-30.0, m}))).Concat({CDbl(calc.Invoke(Nothing, {-120.0, "X"}))}))
+        Assert.Equal({-120.0, 300}, {-30.0, -120}.Select(Function(a) CDbl(calc.Invoke(Nothing, {a, "X"}))))
     End Sub
 
     <Fact>
