@@ -6,7 +6,7 @@ Module RC_Beam_Array
         Dim strFundation As String          '基礎梁（TRUE・FALSE）
         Dim strStrength_concrete As String  'コンクリート強度
         Dim strSyukin_Kind As String        '主筋強度
-        Dim strStar_wrap_Kind As String     'スターラップ強度
+        Dim strStirrup_Kind As String       'スターラップ強度
         Dim strHara_Kind As String          '腹筋強度
         Dim strHabatome_Kind As String      '幅止め筋強度
         Dim intUR_Diameter As Integer       '上端筋径
@@ -21,13 +21,13 @@ Module RC_Beam_Array
         Dim intBR_Number As Integer         '下端筋本数
         Dim intBR_Sub_Number As Integer     '下端2段筋本数
         Dim intBR_Sub3_Number As Integer    '下端3段筋本数
-        Dim intStar_wrap_Diameter As Integer    'スターラップ径
-        Dim intStar_wrap_Pitch As Integer       'スターラップピッチ
-        Dim intSub_Star_wrap_Number As Integer  '中子スターラップ本数
-        Dim intStomach_Diameter As Integer  '腹筋径
-        Dim intStomach As Integer           '腹筋段数
-        Dim intWidth_stop_Diameter As Integer   '幅止め筋径
-        Dim intWidth_stop_Pitch As Integer      '幅止め筋ピッチ
+        Dim intStirrup_Diameter As Integer  'スターラップ径
+        Dim intStirrup_Pitch As Integer     'スターラップピッチ
+        Dim intSub_Stirrup_Number As Integer '中子スターラップ本数
+        Dim intWeb_Diameter As Integer      '腹筋径
+        Dim intWeb As Integer               '腹筋段数
+        Dim intBar_spacing_Diameter As Integer '幅止め筋径
+        Dim intBar_spacing_Pitch As Integer '幅止め筋ピッチ
         Dim dblWide As Double               '幅
         Dim dblHight As Double              '成
         Dim dblKaburi_L As Double           'かぶり厚 左

@@ -734,13 +734,13 @@ Module Stb
                                         ' Val returns 0 for an empty string, so a missing stirrup,
                                         ' web or spacing bar diameter is stored as 0 and does not
                                         ' stop the read.
-                                        .intStar_wrap_Diameter = Val(strTemp)
+                                        .intStirrup_Diameter = Val(strTemp)
                                     Case "D_reinforcement_web"
                                         strTemp = Regex.Replace(strData(1), "[^0-9]", "")
-                                        .intStomach_Diameter = Val(strTemp)
+                                        .intWeb_Diameter = Val(strTemp)
                                     Case "D_bar_spacing"
                                         strTemp = Regex.Replace(strData(1), "[^0-9]", "")
-                                        .intWidth_stop_Diameter = Val(strTemp)
+                                        .intBar_spacing_Diameter = Val(strTemp)
                                     Case "strength_concrete"
                                         .strStrength_concrete = strData(1)
                                     Case "strength_reinforcement_main"
@@ -748,7 +748,7 @@ Module Stb
                                     Case "strength_reinforcement_2nd_main"
                                         '何もしない
                                     Case "strength_stirrup"
-                                        .strStar_wrap_Kind = strData(1)
+                                        .strStirrup_Kind = strData(1)
 
                                     Case "strength_reinforcement_web"
                                         .strHara_Kind = strData(1)
@@ -917,14 +917,14 @@ Module Stb
                                         strdatumBox = Split(str_shapes(i), "=")
                                         ' Two is taken off the file's count, so count_stirrup="4"
                                         ' is stored as 2.
-                                        workBeam(Position + 1).intSub_Star_wrap_Number = CInt(Val(strdatumBox(1))) - 2
+                                        workBeam(Position + 1).intSub_Stirrup_Number = CInt(Val(strdatumBox(1))) - 2
 
                                     Case "pitch_stirrup"
                                         Dim strdatumBox() As String
 
                                         strdatumBox = Split(str_shapes(i), "=")
                                         strTemp = Regex.Replace(strdatumBox(1), "[^0-9]", "")
-                                        workBeam(Position + 1).intStar_wrap_Pitch = CInt(strTemp)
+                                        workBeam(Position + 1).intStirrup_Pitch = CInt(strTemp)
 
                                     Case "count_web"
                                         Dim strdatumBox() As String
@@ -933,7 +933,7 @@ Module Stb
 
                                         ' Halving rounds to even: 2 gives 1, 3 gives 2, 4 gives 2,
                                         ' and 5 gives 2.
-                                        workBeam(Position + 1).intStomach = CInt(CInt(Val(strdatumBox(1))) / 2)
+                                        workBeam(Position + 1).intWeb = CInt(CInt(Val(strdatumBox(1))) / 2)
                                     Case "count_bar_spacing"
                                     Case "pitch_bar_spacing"
                                         Dim strdatumBox() As String
@@ -941,7 +941,7 @@ Module Stb
                                         strdatumBox = Split(str_shapes(i), "=")
 
                                         strTemp = Regex.Replace(strdatumBox(1), "[^0-9]", "")
-                                        workBeam(Position + 1).intWidth_stop_Pitch = CInt(Val(strTemp))
+                                        workBeam(Position + 1).intBar_spacing_Pitch = CInt(Val(strTemp))
 
                                 End Select
                             Next
@@ -1020,7 +1020,7 @@ Module Stb
 
                                         strdatumBox = Split(str_shapes(i), "=")
 
-                                        workBeam(Position + 1).intSub_Star_wrap_Number = CInt(Val(strdatumBox(1))) - 2
+                                        workBeam(Position + 1).intSub_Stirrup_Number = CInt(Val(strdatumBox(1))) - 2
 
                                     Case "pitch_stirrup"
                                         Dim strdatumBox() As String
@@ -1028,14 +1028,14 @@ Module Stb
                                         strdatumBox = Split(str_shapes(i), "=")
 
                                         strTemp = Regex.Replace(strdatumBox(1), "[^0-9]", "")
-                                        workBeam(Position + 1).intStar_wrap_Pitch = CInt(Val(strTemp))
+                                        workBeam(Position + 1).intStirrup_Pitch = CInt(Val(strTemp))
 
                                     Case "count_web"
                                         Dim strdatumBox() As String
 
                                         strdatumBox = Split(str_shapes(i), "=")
 
-                                        workBeam(Position + 1).intStomach = CInt(CInt(Val(strdatumBox(1))) / 2)
+                                        workBeam(Position + 1).intWeb = CInt(CInt(Val(strdatumBox(1))) / 2)
                                     Case "count_bar_spacing"
 
                                     Case "pitch_bar_spacing"
@@ -1044,7 +1044,7 @@ Module Stb
                                         strdatumBox = Split(str_shapes(i), "=")
 
                                         strTemp = Regex.Replace(strdatumBox(1), "[^0-9]", "")
-                                        workBeam(Position + 1).intWidth_stop_Pitch = CInt(Val(strTemp))
+                                        workBeam(Position + 1).intBar_spacing_Pitch = CInt(Val(strTemp))
 
                                 End Select
                             Next

@@ -41,13 +41,13 @@ Public Class StbTests
         Assert.Equal({"2G1 端部_1 450 800 5 2 3", "2G1 中央 400 700 3 0 4", "2G1 端部_2 450 800 5 0 3", "1FG1 全断面 300 600 3 0 3"},
                      StbBeam.Skip(1).Select(Function(b) String.Join(" ", b.strName, b.strPosition, b.dblWide, b.dblHight, b.intUR_Number, b.intUR_Sub_Number, b.intBR_Number)))
         With StbBeam(1)
-            Assert.Equal({25, 25, 13, 10, 2, 100, 1}, {.intUR_Diameter, .intBR_Diameter, .intStar_wrap_Diameter, .intStomach_Diameter, .intSub_Star_wrap_Number, .intStar_wrap_Pitch, .intStomach})
+            Assert.Equal({25, 25, 13, 10, 2, 100, 1}, {.intUR_Diameter, .intBR_Diameter, .intStirrup_Diameter, .intWeb_Diameter, .intSub_Stirrup_Number, .intStirrup_Pitch, .intWeb})
             'かぶり厚は最小30
             Assert.Equal({40.0, 40, 30, 40}, {.dblKaburi_L, .dblKaburi_R, .dblKaburi_Top, .dblKaburi_Botom})
         End With
         '基礎梁は最小40、腹筋3は2段
         Assert.Equal({40.0, 50, 40, 60}, {StbBeam(4).dblKaburi_L, StbBeam(4).dblKaburi_R, StbBeam(4).dblKaburi_Top, StbBeam(4).dblKaburi_Botom})
-        Assert.Equal(2, StbBeam(4).intStomach)
+        Assert.Equal(2, StbBeam(4).intWeb)
     End Sub
 
     <Fact>
