@@ -872,75 +872,49 @@ Module Stb
                                 strData = Split(str_shapes(i), "=")
                                 Select Case strData(0)
                                     Case "count_main_top_1st"
-                                        Dim strdatumBox() As String
                                         Dim intCount As Integer
 
-                                        strdatumBox = Split(str_shapes(i), "=")
                                         ' This value goes through CInt directly, so a non-numeric
                                         ' value throws and ends the read. A zero count marks the
                                         ' section unusable.
-                                        intCount = CInt(strdatumBox(1))
+                                        intCount = CInt(strData(1))
                                         If intCount = 0 Then
                                             blnEnableReadAllR_Left_Bar = False
                                             blnEnableReadAllR_Right_Bar = True
                                             blnEnableBeam = False
                                         Else
-                                            workBeam(Position + 1).intUR_Number = CInt(Val(strdatumBox(1)))
+                                            workBeam(Position + 1).intUR_Number = CInt(Val(strData(1)))
                                         End If
 
                                     Case "count_main_top_2nd"
-                                        Dim strdatumBox() As String
-                                        strdatumBox = Split(str_shapes(i), "=")
-                                        workBeam(Position + 1).intUR_Sub_Number = CInt(Val(strdatumBox(1)))
+                                        workBeam(Position + 1).intUR_Sub_Number = CInt(Val(strData(1)))
 
                                     Case "count_main_top_3rd"
-                                        Dim strdatumBox() As String
-                                        strdatumBox = Split(str_shapes(i), "=")
-                                        workBeam(Position + 1).intUR_Sub3_Number = CInt(Val(strdatumBox(1)))
+                                        workBeam(Position + 1).intUR_Sub3_Number = CInt(Val(strData(1)))
                                     Case "count_main_bottom_1st"
-                                        Dim strdatumBox() As String
-                                        strdatumBox = Split(str_shapes(i), "=")
-                                        workBeam(Position + 1).intBR_Number = CInt(Val(strdatumBox(1)))
+                                        workBeam(Position + 1).intBR_Number = CInt(Val(strData(1)))
 
                                     Case "count_main_bottom_2nd"
-                                        Dim strdatumBox() As String
-                                        strdatumBox = Split(str_shapes(i), "=")
-
-                                        workBeam(Position + 1).intBR_Sub_Number = CInt(Val(strdatumBox(1)))
+                                        workBeam(Position + 1).intBR_Sub_Number = CInt(Val(strData(1)))
 
                                     Case "count_main_bottom_3rd"
-                                        Dim strdatumBox() As String
-                                        strdatumBox = Split(str_shapes(i), "=")
-                                        workBeam(Position + 1).intBR_Sub3_Number = CInt(Val(strdatumBox(1)))
+                                        workBeam(Position + 1).intBR_Sub3_Number = CInt(Val(strData(1)))
                                     Case "count_stirrup"
-                                        Dim strdatumBox() As String
-                                        strdatumBox = Split(str_shapes(i), "=")
                                         ' Two is taken off the file's count, so count_stirrup="4"
                                         ' is stored as 2.
-                                        workBeam(Position + 1).intSub_Stirrup_Number = CInt(Val(strdatumBox(1))) - 2
+                                        workBeam(Position + 1).intSub_Stirrup_Number = CInt(Val(strData(1))) - 2
 
                                     Case "pitch_stirrup"
-                                        Dim strdatumBox() As String
-
-                                        strdatumBox = Split(str_shapes(i), "=")
-                                        strTemp = Regex.Replace(strdatumBox(1), "[^0-9]", "")
+                                        strTemp = Regex.Replace(strData(1), "[^0-9]", "")
                                         workBeam(Position + 1).intStirrup_Pitch = CInt(strTemp)
 
                                     Case "count_web"
-                                        Dim strdatumBox() As String
-
-                                        strdatumBox = Split(str_shapes(i), "=")
-
                                         ' Halving rounds to even: 2 gives 1, 3 gives 2, 4 gives 2,
                                         ' and 5 gives 2.
-                                        workBeam(Position + 1).intWeb = CInt(CInt(Val(strdatumBox(1))) / 2)
+                                        workBeam(Position + 1).intWeb = CInt(CInt(Val(strData(1))) / 2)
                                     Case "count_bar_spacing"
                                     Case "pitch_bar_spacing"
-                                        Dim strdatumBox() As String
-
-                                        strdatumBox = Split(str_shapes(i), "=")
-
-                                        strTemp = Regex.Replace(strdatumBox(1), "[^0-9]", "")
+                                        strTemp = Regex.Replace(strData(1), "[^0-9]", "")
                                         workBeam(Position + 1).intBar_spacing_Pitch = CInt(Val(strTemp))
 
                                 End Select
@@ -971,79 +945,41 @@ Module Stb
 
                                 Select Case strData(0)
                                     Case "count_main_top_1st"
-                                        Dim strdatumBox() As String
                                         Dim intCount As Integer
-                                        strdatumBox = Split(str_shapes(i), "=")
-                                        intCount = CInt(strdatumBox(1))
+                                        intCount = CInt(strData(1))
                                         If intCount = 0 Then
                                             blnEnableReadAllR_Left_Bar = False
                                             blnEnableReadAllR_Right_Bar = True
                                             blnEnableBeam = False
                                         Else
-                                            workBeam(Position + 1).intUR_Number = CInt(Val(strdatumBox(1)))
+                                            workBeam(Position + 1).intUR_Number = CInt(Val(strData(1)))
                                         End If
 
                                     Case "count_main_top_2nd"
-                                        Dim strdatumBox() As String
-
-                                        strdatumBox = Split(str_shapes(i), "=")
-                                        workBeam(Position + 1).intUR_Sub_Number = CInt(Val(strdatumBox(1)))
+                                        workBeam(Position + 1).intUR_Sub_Number = CInt(Val(strData(1)))
 
                                     Case "count_main_top_3rd"
-                                        Dim strdatumBox() As String
-
-                                        strdatumBox = Split(str_shapes(i), "=")
-                                        workBeam(Position + 1).intUR_Sub3_Number = CInt(Val(strdatumBox(1)))
+                                        workBeam(Position + 1).intUR_Sub3_Number = CInt(Val(strData(1)))
                                     Case "count_main_bottom_1st"
-                                        Dim strdatumBox() As String
-
-                                        strdatumBox = Split(str_shapes(i), "=")
-
-
-                                        workBeam(Position + 1).intBR_Number = CInt(Val(strdatumBox(1)))
+                                        workBeam(Position + 1).intBR_Number = CInt(Val(strData(1)))
 
                                     Case "count_main_bottom_2nd"
-                                        Dim strdatumBox() As String
-
-                                        strdatumBox = Split(str_shapes(i), "=")
-
-                                        workBeam(Position + 1).intBR_Sub_Number = CInt(Val(strdatumBox(1)))
+                                        workBeam(Position + 1).intBR_Sub_Number = CInt(Val(strData(1)))
 
                                     Case "count_main_bottom_3rd"
-                                        Dim strdatumBox() As String
-
-                                        strdatumBox = Split(str_shapes(i), "=")
-
-                                        workBeam(Position + 1).intBR_Sub3_Number = CInt(Val(strdatumBox(1)))
+                                        workBeam(Position + 1).intBR_Sub3_Number = CInt(Val(strData(1)))
                                     Case "count_stirrup"
-                                        Dim strdatumBox() As String
-
-                                        strdatumBox = Split(str_shapes(i), "=")
-
-                                        workBeam(Position + 1).intSub_Stirrup_Number = CInt(Val(strdatumBox(1))) - 2
+                                        workBeam(Position + 1).intSub_Stirrup_Number = CInt(Val(strData(1))) - 2
 
                                     Case "pitch_stirrup"
-                                        Dim strdatumBox() As String
-
-                                        strdatumBox = Split(str_shapes(i), "=")
-
-                                        strTemp = Regex.Replace(strdatumBox(1), "[^0-9]", "")
+                                        strTemp = Regex.Replace(strData(1), "[^0-9]", "")
                                         workBeam(Position + 1).intStirrup_Pitch = CInt(Val(strTemp))
 
                                     Case "count_web"
-                                        Dim strdatumBox() As String
-
-                                        strdatumBox = Split(str_shapes(i), "=")
-
-                                        workBeam(Position + 1).intWeb = CInt(CInt(Val(strdatumBox(1))) / 2)
+                                        workBeam(Position + 1).intWeb = CInt(CInt(Val(strData(1))) / 2)
                                     Case "count_bar_spacing"
-
                                     Case "pitch_bar_spacing"
-                                        Dim strdatumBox() As String
-
-                                        strdatumBox = Split(str_shapes(i), "=")
-
-                                        strTemp = Regex.Replace(strdatumBox(1), "[^0-9]", "")
+                                        strTemp = Regex.Replace(strData(1), "[^0-9]", "")
                                         workBeam(Position + 1).intBar_spacing_Pitch = CInt(Val(strTemp))
 
                                 End Select
