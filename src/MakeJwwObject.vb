@@ -7,7 +7,7 @@ Module MakeJwwObject
     ''' dbl_Kakudo. Element arrays are read from index 1, so whatever sits at index 0 is never
     ''' written. The function always returns True.
     ''' </summary>
-    Public Function Element_Data_Set(Data As LANRIRIX.jwc_tenp_read, ByVal dbl_X As Double, ByVal dbl_Y As Double, _
+    Public Function Element_Data_Set(Data As LANRIRIX.jwc_temp_read, ByVal dbl_X As Double, ByVal dbl_Y As Double, _
     ByVal dbl_Kakudo As Double, Optional ByVal dblOffSetX As Double = 0, Optional ByVal dblOffSetY As Double = 0, _
     Optional ByVal intLineType As Integer = 0, Optional ByVal intLineColor As Integer = 0) As Boolean
         Dim dblGX1 As Double, dblGY1 As Double          '始点
@@ -1238,7 +1238,7 @@ Module MakeJwwObject
     ''' to 2 to 4 and UBound becomes 4. A negative target removes index 0. A target at or beyond
     ''' UBound only drops the last item.
     ''' </summary>
-    Public Sub Del_Dot(ByRef Data As LANRIRIX.jwc_tenp_read.JwcData, ByVal lngTaegetNo As Long)
+    Public Sub Del_Dot(ByRef Data As LANRIRIX.jwc_temp_read.JwcData, ByVal lngTaegetNo As Long)
         Dim lngLoopPoint As Long            '現在の点
 
         For lngLoopPoint = Math.Max(lngTaegetNo, 0) + 1 To UBound(Data.Sudtten)
@@ -1252,7 +1252,7 @@ Module MakeJwwObject
     ''' Removes the arc or circle at lngTaegetNo by the same shift and shrink as Del_Dot, with
     ''' the same handling of out-of-range targets.
     ''' </summary>
-    Public Sub Del_Enko(ByRef Data As LANRIRIX.jwc_tenp_read.JwcData, ByVal lngTaegetNo As Long)
+    Public Sub Del_Enko(ByRef Data As LANRIRIX.jwc_temp_read.JwcData, ByVal lngTaegetNo As Long)
         Dim lngLoopPoint As Long            '現在の点
 
         For lngLoopPoint = Math.Max(lngTaegetNo, 0) + 1 To UBound(Data.SudtEnko)
@@ -1265,7 +1265,7 @@ Module MakeJwwObject
     ''' <summary>
     ''' Removes the line at lngTaegetNo by the same shift and shrink as Del_Dot.
     ''' </summary>
-    Public Sub Del_Sen(ByRef Data As LANRIRIX.jwc_tenp_read.JwcData, ByVal lngTaegetNo As Long)
+    Public Sub Del_Sen(ByRef Data As LANRIRIX.jwc_temp_read.JwcData, ByVal lngTaegetNo As Long)
         Dim lngLoopPoint As Long            '現在の点
 
         For lngLoopPoint = Math.Max(lngTaegetNo, 0) + 1 To UBound(Data.SudtSen)
@@ -1278,7 +1278,7 @@ Module MakeJwwObject
     ''' <summary>
     ''' Removes the text at lngTaegetNo by the same shift and shrink as Del_Dot.
     ''' </summary>
-    Public Sub Del_Moji(ByRef Data As LANRIRIX.jwc_tenp_read.JwcData, ByVal lngTaegetNo As Long)
+    Public Sub Del_Moji(ByRef Data As LANRIRIX.jwc_temp_read.JwcData, ByVal lngTaegetNo As Long)
         Dim lngLoopPoint As Long            '現在の点
 
         For lngLoopPoint = Math.Max(lngTaegetNo, 0) + 1 To UBound(Data.SudtMoji)
@@ -1291,7 +1291,7 @@ Module MakeJwwObject
     ''' <summary>
     ''' Removes the solid at lngTaegetNo by the same shift and shrink as Del_Dot.
     ''' </summary>
-    Public Sub Del_Solid(ByRef Data As LANRIRIX.jwc_tenp_read.JwcData, ByVal lngTaegetNo As Long)
+    Public Sub Del_Solid(ByRef Data As LANRIRIX.jwc_temp_read.JwcData, ByVal lngTaegetNo As Long)
         Dim lngLoopPoint As Long            '現在の点
 
         For lngLoopPoint = Math.Max(lngTaegetNo, 0) + 1 To UBound(Data.SudtSolid)
@@ -1304,7 +1304,7 @@ Module MakeJwwObject
     ''' <summary>
     ''' Removes the dimension at lngTaegetNo by the same shift and shrink as Del_Dot.
     ''' </summary>
-    Public Sub Del_Sunpou(ByRef Data As LANRIRIX.jwc_tenp_read.JwcData, ByVal lngTaegetNo As Long)
+    Public Sub Del_Sunpou(ByRef Data As LANRIRIX.jwc_temp_read.JwcData, ByVal lngTaegetNo As Long)
         Dim lngLoopPoint As Long            '現在の点
 
         For lngLoopPoint = Math.Max(lngTaegetNo, 0) + 1 To UBound(Data.SudtSunpou)
@@ -1319,7 +1319,7 @@ Module MakeJwwObject
     ''' Appends at UBound + 1. On an array whose UBound is 0, the new item lands at index 1, the
     ''' first index Element_Data_Set writes.
     ''' </summary>
-    Public Sub Add_Enko(ByRef Data As LANRIRIX.jwc_tenp_read.JwcData, ByVal Enko As LANRIRIX.jwc_tenp_read.P_Enko)
+    Public Sub Add_Enko(ByRef Data As LANRIRIX.jwc_temp_read.JwcData, ByVal Enko As LANRIRIX.jwc_temp_read.P_Enko)
         '配列を一つ広げる
         ReDim Preserve Data.SudtEnko(UBound(Data.SudtEnko) + 1)
         Data.SudtEnko(UBound(Data.SudtEnko)) = Enko
@@ -1328,7 +1328,7 @@ Module MakeJwwObject
     ''' <summary>
     ''' Appends a line at UBound + 1, the same way as Add_Enko.
     ''' </summary>
-    Public Sub Add_Sen(ByRef Data As LANRIRIX.jwc_tenp_read.JwcData, ByVal Sen As LANRIRIX.jwc_tenp_read.P_Sen)
+    Public Sub Add_Sen(ByRef Data As LANRIRIX.jwc_temp_read.JwcData, ByVal Sen As LANRIRIX.jwc_temp_read.P_Sen)
         '配列を一つ広げる
         ReDim Preserve Data.SudtSen(UBound(Data.SudtSen) + 1)
         Data.SudtSen(UBound(Data.SudtSen)) = Sen
@@ -1337,7 +1337,7 @@ Module MakeJwwObject
     ''' <summary>
     ''' Appends a text at UBound + 1, the same way as Add_Enko.
     ''' </summary>
-    Public Sub Add_Moji(ByRef Data As LANRIRIX.jwc_tenp_read.JwcData, ByVal Moji As LANRIRIX.jwc_tenp_read.P_Moji)
+    Public Sub Add_Moji(ByRef Data As LANRIRIX.jwc_temp_read.JwcData, ByVal Moji As LANRIRIX.jwc_temp_read.P_Moji)
         '配列を一つ広げる
         ReDim Preserve Data.SudtMoji(UBound(Data.SudtMoji) + 1)
         Data.SudtMoji(UBound(Data.SudtMoji)) = Moji
@@ -1345,7 +1345,7 @@ Module MakeJwwObject
     ''' <summary>
     ''' Appends a point at UBound + 1, the same way as Add_Enko.
     ''' </summary>
-    Public Sub Add_Ten(ByRef Data As LANRIRIX.jwc_tenp_read.JwcData, ByVal Ten As LANRIRIX.jwc_tenp_read.P_Ten)
+    Public Sub Add_Ten(ByRef Data As LANRIRIX.jwc_temp_read.JwcData, ByVal Ten As LANRIRIX.jwc_temp_read.P_Ten)
         '配列を一つ広げる
         ReDim Preserve Data.Sudtten(UBound(Data.Sudtten) + 1)
         Data.Sudtten(UBound(Data.Sudtten)) = Ten
@@ -1353,7 +1353,7 @@ Module MakeJwwObject
     ''' <summary>
     ''' Appends a dimension at UBound + 1, the same way as Add_Enko.
     ''' </summary>
-    Public Sub Add_Sunpou(ByRef Data As LANRIRIX.jwc_tenp_read.JwcData, ByVal Sunpou As LANRIRIX.jwc_tenp_read.P_Sunpou)
+    Public Sub Add_Sunpou(ByRef Data As LANRIRIX.jwc_temp_read.JwcData, ByVal Sunpou As LANRIRIX.jwc_temp_read.P_Sunpou)
         '配列を一つ広げる
         ReDim Preserve Data.SudtSunpou(UBound(Data.SudtSunpou) + 1)
         Data.SudtSunpou(UBound(Data.SudtSunpou)) = Sunpou
@@ -1361,7 +1361,7 @@ Module MakeJwwObject
     ''' <summary>
     ''' Appends a solid at UBound + 1, the same way as Add_Enko.
     ''' </summary>
-    Public Sub Add_Solid(ByRef Data As LANRIRIX.jwc_tenp_read.JwcData, ByVal Solid As LANRIRIX.jwc_tenp_read.P_Solid)
+    Public Sub Add_Solid(ByRef Data As LANRIRIX.jwc_temp_read.JwcData, ByVal Solid As LANRIRIX.jwc_temp_read.P_Solid)
         '配列を一つ広げる
         ReDim Preserve Data.SudtSolid(UBound(Data.SudtSolid) + 1)
         Data.SudtSolid(UBound(Data.SudtSolid)) = Solid

@@ -22,7 +22,7 @@ Module Working_Array
     Public ColorType(10) As Color
     Public blnCheckState As Boolean
     Public strFileName As String = "jwc_temp.txt"
-    Public CL As New jwc_tenp_read
+    Public CL As New jwc_temp_read
     Public strFoldName As String
 
     '後のための予備

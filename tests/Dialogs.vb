@@ -48,7 +48,7 @@ Module Dialogs
         udtGlayNo = 99 : udtLayNo = 99
         ReDim StbColumn(0)
         ReDim StbBeam(0)
-        CL = New LANRIRIX.jwc_tenp_read
+        CL = New LANRIRIX.jwc_temp_read
         CL.JwcTempRead(DataFile("jwc_temp.txt"))
     End Sub
 

@@ -28,7 +28,7 @@ Public Class HantenTests
     <Fact>
     Public Sub HantenAngle_ConvertsPasteAnglesByMode()
         HantenAngle(30, 120, "X")
-        Dim calc As Reflection.MethodInfo = GetType(LANRIRIX.jwc_tenp_read).Assembly.GetType("LANRIRIX.Hanten").GetMethod("Calc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim calc As Reflection.MethodInfo = GetType(LANRIRIX.jwc_temp_read).Assembly.GetType("LANRIRIX.Hanten").GetMethod("Calc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
         Assert.Equal({120.0, -60, -150, 0}, {"X", "y", "Xy", "Z"}.Select(Function(m) CDbl(calc.Invoke(Nothing, {30.0, m}))))
         '負の角度も範囲に入る
         Assert.Equal({-120.0, 300}, {-30.0, -120}.Select(Function(a) CDbl(calc.Invoke(Nothing, {a, "X"}))))

@@ -1,4 +1,4 @@
-Imports LANRIRIX.jwc_tenp_read
+Imports LANRIRIX.jwc_temp_read
 
 Public Class JwcTempTests
     Public Sub New()
@@ -41,7 +41,7 @@ Public Class JwcTempTests
         Element_Data_Set(CL, 0, 0, 0)
         Dim strFile As String = Path.GetTempFileName()
         File.WriteAllText(strFile, strWbuff.ToString(), Text.Encoding.GetEncoding("shift_jis"))
-        Dim back As New LANRIRIX.jwc_tenp_read
+        Dim back As New LANRIRIX.jwc_temp_read
         back.JwcTempRead(strFile)
         File.Delete(strFile)
         Assert.Equal(CL.JwcTempData.SudtSen, back.JwcTempData.SudtSen)
@@ -87,7 +87,7 @@ Public Class JwcTempTests
 
     <Fact>
     Public Sub AddAndDelete_KeepOrderAndIndexZeroEmpty()
-        Dim data As JwcData = New LANRIRIX.jwc_tenp_read().JwcTempData
+        Dim data As JwcData = New LANRIRIX.jwc_temp_read().JwcTempData
         For i = 1 To 4
             Add_Sen(data, New P_Sen With {.dblX1 = i})
             Add_Ten(data, New P_Ten With {.dblX1 = i})

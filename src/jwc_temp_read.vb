@@ -2,7 +2,7 @@
 ''' ホストが書き出したjwc_temp.txt（Shift_JIS）を読み込み、JwcTempDataに格納するクラス。
 ''' 要素の配列は添字1から入り、添字0は常に空。
 ''' </summary>
-Public Class jwc_tenp_read
+Public Class jwc_temp_read
     'ヘッダー
     Public Structure P_Header
         Dim strHs() As String       'レイヤグループ0～Fの縮尺 (1～16)
@@ -93,7 +93,7 @@ Public Class jwc_tenp_read
         Dim udtSunpou As New P_Sunpou
         Dim intSunpou As Integer    '1:msgの後 2:寸法線の後 3:寸法文字の後
 
-        JwcTempData = New jwc_tenp_read().JwcTempData
+        JwcTempData = New jwc_temp_read().JwcTempData
         For Each strLine As String In strLines
             strToken = Split(Trim(Split(strLine, """")(0)))
             strToken = Array.FindAll(strToken, Function(s) s <> "")
