@@ -595,8 +595,8 @@ Module Stb
     ''' </summary>
     Public Function Stb_Open_Beam() As Integer
         Dim blnEnableIDRead As Boolean
-        Dim blnEnableReadRC_Col_Figure As Boolean
-        Dim blnEnableReadRC_Col_Bar_Arrangement As Boolean
+        Dim blnEnableReadRC_Beam_Figure As Boolean
+        Dim blnEnableReadRC_Beam_Bar_Arrangement As Boolean
         Dim blnEnableReadAllR_Left_Bar As Boolean
         Dim blnEnableReadAllR_Right_Bar As Boolean
         Dim blnEnableBeam As Boolean
@@ -613,8 +613,8 @@ Module Stb
         Dim fName As String, strDatas() As String, strTemp As String
         Dim limit_cover As Double
         blnEnableIDRead = False
-        blnEnableReadRC_Col_Figure = False
-        blnEnableReadRC_Col_Bar_Arrangement = False
+        blnEnableReadRC_Beam_Figure = False
+        blnEnableReadRC_Beam_Bar_Arrangement = False
         number = 0
         blnEnableReadAllR_Left_Bar = True
         blnEnableReadAllR_Right_Bar = False
@@ -812,7 +812,7 @@ Module Stb
                     End If
                 Else
                     '断面部分
-                    If blnEnableReadRC_Col_Figure = True Then
+                    If blnEnableReadRC_Beam_Figure = True Then
                         '断面属性部分
                         str_shapes = Split(Replace(Trim(strDatas(k)), Chr(34), ""), " ")
                         '一度にworkBeamの読み込みを行う
@@ -848,10 +848,10 @@ Module Stb
                                 End Select
                             End If
                         Next
-                        blnEnableReadRC_Col_Figure = False
+                        blnEnableReadRC_Beam_Figure = False
 
                     End If
-                    If blnEnableReadRC_Col_Bar_Arrangement = True Then
+                    If blnEnableReadRC_Beam_Bar_Arrangement = True Then
                         '断面属性部分
                         str_shapes = Split(Replace(Trim(strDatas(k)), Chr(34), ""), " ")
                         ' START, CENTER and END map to Position 0, 1 and 2, and the working copy
@@ -935,7 +935,7 @@ Module Stb
                                     workBeam(3).strPosition = "端部_2"
                                     ReDim Preserve StbBeam(UBound(StbBeam) + 1)
                                     StbBeam(UBound(StbBeam)) = workBeam(3)
-                                    blnEnableReadRC_Col_Bar_Arrangement = False
+                                    blnEnableReadRC_Beam_Bar_Arrangement = False
                             End Select
                         ElseIf InStr(strDatas(k), "<StbSecBeam_Same_Section") <> 0 Then
                             ' A same-for-all section fills only slot 1.
@@ -999,11 +999,11 @@ Module Stb
                     End If
                     ' InStr is used here, so tag lines may be indented. As in the column reader,
                     ' these flags change only after the line has been processed.
-                    If InStr(strDatas(k), "<StbSecFigure>") > 0 Then blnEnableReadRC_Col_Figure = True
-                    If InStr(strDatas(k), "</StbSecFigure>") > 0 Then blnEnableReadRC_Col_Figure = False
-                    If InStr(strDatas(k), "<StbSecBar_Arrangement>") > 0 Then blnEnableReadRC_Col_Bar_Arrangement = True
+                    If InStr(strDatas(k), "<StbSecFigure>") > 0 Then blnEnableReadRC_Beam_Figure = True
+                    If InStr(strDatas(k), "</StbSecFigure>") > 0 Then blnEnableReadRC_Beam_Figure = False
+                    If InStr(strDatas(k), "<StbSecBar_Arrangement>") > 0 Then blnEnableReadRC_Beam_Bar_Arrangement = True
                     If InStr(strDatas(k), "</StbSecBar_Arrangement>") > 0 Then
-                        blnEnableReadRC_Col_Bar_Arrangement = False
+                        blnEnableReadRC_Beam_Bar_Arrangement = False
                         blnEnableIDRead = False
                     End If
 
