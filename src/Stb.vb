@@ -541,13 +541,13 @@ Module Stb
                             With StbColumn(UBound(StbColumn))
                                 Select Case strData(0)
                                     Case "count_main_X_1st"
-                                        .intX_Number = CInt(CDbl(strTemp))
+                                        .intX_Number = CInt(strTemp)
                                     Case "count_main_Y_1st"
-                                        .intY_Number = CInt(CDbl(strTemp))
+                                        .intY_Number = CInt(strTemp)
                                     Case "count_main_total"
                                         'なにもしない
                                     Case "pitch_band"
-                                        .intHoop_Pitch = CInt(CDbl(strTemp))
+                                        .intHoop_Pitch = CInt(strTemp)
                                     Case "count_band_dir_X"
                                         ' Two is taken off the file's count, so
                                         ' count_band_dir_X="4" is stored as 2.
