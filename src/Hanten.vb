@@ -45,8 +45,6 @@ Module Hanten
         Dim dblOldY As Double
         Dim dblEndX As Double
         Dim dblEndY As Double
-        Dim dblLineX As Double
-        Dim dblLineY As Double
         Dim dblMoveX As Double
         Dim dblMoveY As Double
         Dim dblKaku As Double
@@ -69,8 +67,6 @@ Module Hanten
             dblOldY = dblY1
             dblEndX = dblX2 - dblOldX
             dblEndY = dblY2 - dblOldY
-            dblLineX = dblX2 - dblOldX
-            dblLineY = dblY2 - dblOldY
             ' The target is moved relative to the first point so the rotation can be made about
             ' the origin.
             dblMoveX = dblTarGetX - dblOldX

@@ -24,13 +24,11 @@ Module MakeJwwObject
         Dim intSolidPoint As Integer
         Dim intTenPoint As Integer
         Dim intSunpouPoint As Integer
-        Dim strTemp As String
         ' Both trackers start empty, so the first element of any kind always writes an lc and
         ' an lt line. The trackers are shared by all element kinds in one call, so a circle
         ' with the same colour as the last line writes no new lc.
         udtPrevColor = ""
         udtPrevtype = ""
-        strTemp = ""
         With StrWBuff
             '線種の指定が有る場合はそちらを出力する
             If intLineType > 2 Then
@@ -851,10 +849,8 @@ Module MakeJwwObject
       ByVal dblMojiType As Double, ByVal intKiten As Integer, Optional intMode As Integer = 0) As Boolean
 
         Dim dblMojilong As Double
-        Dim dblMojiHaba As Double
         Dim dblHabaP(0 To 1) As Double
         Dim blnHantenFlg As Boolean
-        dblMojiHaba = 1
 
         '********************************************************
         With Working_Array.strWbuff
@@ -1120,27 +1116,15 @@ Module MakeJwwObject
                     ByVal strText As String, ByVal dblMojiType As Double, ByVal strKitenMode As String, _
                     ByVal intMode As Integer, ByVal dblHanare As Double, ByVal dblHikidashiNagasa As Double)
 
-        Dim dblHikidashiHaniP(0 To 1) As Double
         Dim dblMojilong As Double
         Dim dblHabaP(0 To 1) As Double
-        Dim dblMojiHaniP(0 To 1) As Double      'データの始点座標
-        Dim dblMojiHaniHabaS(0 To 1) As Double
-        Dim dblTergetHyoten(0 To 1) As Double
         Dim dblMojiSize As Double
         Dim dblTempDouble As Double
         Dim dblTempDoubleY As Double
-        Dim dblScaleHaba As Double
         Dim dblYeni As Double
         '----------------------------------------------------------------------------------------------------------------
 
-        dblScaleHaba = 1                                        '仮　拡大値
         dblYeni = 0.00001                                       '比較用
-        dblMojiHaniP(0) = dblXp
-        dblMojiHaniP(1) = dblYp
-        dblTergetHyoten(0) = (dblTargetX1 + dblTargetX2) / 2
-        dblTergetHyoten(1) = (dblTargetY1 + dblTargetY2) / 2
-        dblHikidashiHaniP(0) = (dblTargetX1 + dblTargetX2) / 2
-        dblHikidashiHaniP(1) = (dblTargetY1 + dblTargetY2) / 2
 
         '------------------------------------------------------------------------------------------------------------------------
         '３桁区切りの場合の処理
